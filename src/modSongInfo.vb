@@ -19,6 +19,60 @@ Module modSongInfo
             Dim index As Integer
         End Structure
 
+        Public Sub New(ByVal fn As String)
+            Dim objGUID As Guid
+            Dim objStart, objSize As Long
+            Dim objCount As Integer
+            Dim i As Integer
+
+            'open file for random access
+            Try
+                stream = New FileStream(fn, FileMode.Open, FileAccess.Read)
+                br = New BinaryReader(stream)
+            Catch e As Exception
+                Throw New Exception("Could not open " & fn)
+            End Try
+
+            attrs = New Hashtable
+            attrValues = New ArrayList
+            hdrGUID = New Guid("75B22630-668E-11CF-A6D9-00AA0062CE6C")
+            contentGUID = New Guid("75B22633-668E-11CF-A6D9-00AA0062CE6C")
+            extendedContentGUID = New Guid("D2D0A440-E307-11D2-97F0-00A0C95EA850")
+
+            ' As in ID3V1Tag, every exception from here on is swallowed and what was read before it
+            ' keeps its value.
+            Try
+                'read in the header object, verify its GUID
+                If New Guid(br.ReadBytes(16)) <> hdrGUID Then
+                    Throw New Exception("No valid ASF header")
+                End If
+                objSize = br.ReadInt64
+                objCount = br.ReadInt32
+                br.ReadBytes(2) 'two reserved bytes
+
+                ' Each object is a GUID and a size that counts the whole object.
+                For i = 0 To objCount - 1
+                    objStart = stream.Position
+                    objGUID = New Guid(br.ReadBytes(16))
+                    objSize = br.ReadInt64
+                    If objGUID = contentGUID Then
+                        processContentBlock()
+                    ElseIf objGUID = extendedContentGUID Then
+                        processExtendedContentBlock()
+                    End If
+                    stream.Seek(objStart + objSize, SeekOrigin.Begin)
+                Next
+
+                album = getStringAttribute("WM/AlbumTitle")
+
+            Catch e As Exception
+
+            Finally
+                br.Close()
+                stream.Close()
+            End Try
+        End Sub
+
         ''' <summary>
         ''' len counts characters including the terminator, so len - 1 characters are kept and one
         ''' more 16-bit unit is read and dropped. For example, len 5 yields a 4-character string and
