@@ -475,9 +475,9 @@ Partial Class frmMain
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.ClientSize = New System.Drawing.Size(712, 472)
         Me.ControlBox = False
-        Me.Controls.Add(Me.picScreenSaver)
         Me.Controls.Add(Me.lblSSTime)
         Me.Controls.Add(Me.lblSSArtist)
+        Me.Controls.Add(Me.picScreenSaver)
         Me.Controls.Add(Me.grpPlayer)
         Me.MaximizeBox = False
         Me.MinimizeBox = False
