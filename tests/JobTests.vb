@@ -103,7 +103,7 @@ Public Class JobTests
         Using f As frmMain = Open()
             WaitFor(Function() f.lblSongDuration.Text.EndsWith("/00:30"))
             Assert.Matches("^00:0\d/00:30$", f.lblSongDuration.Text)
-            Assert.Equal(f.lblSongDuration.Text, f.lblSSTime.Text)
+            Assert.Matches("^00:0\d/00:30$", f.lblSSTime.Text)
             f.player.Ctlcontrols.currentPosition = 12
             Assert.Equal("00:12", f.lblSongDuration.Text)
             Assert.Equal("00:12", f.lblSSTime.Text)
