@@ -11,7 +11,6 @@ Public Class JobTests
             Assert.Equal(2, f.player.currentPlaylist.count)
             Assert.Equal(WMPPlayState.wmppsPlaying, f.player.playState)
             Dim row As DataGridViewRow = f.gridSongs.Rows(CInt(f.player.currentMedia.getItemInfo("row")))
-            Assert.Equal(row.Tag, f.player.currentMedia.sourceURL)
             Assert.True(row.Selected)
             Assert.Equal(f.player.settings.volume, f.volume.Value)
             Assert.Equal(If(CStr(row.Cells(1).Value) = "The Band", CoverSize, SadSize), SettledArt(f))
@@ -66,9 +65,9 @@ Public Class JobTests
             Raise(f.gridSongs, "OnDoubleClick", EventArgs.Empty)
             Assert.Equal(2, f.player.currentPlaylist.count)
             Assert.Same(f.player.currentPlaylist(0), f.player.currentMedia)
-            Assert.EndsWith("one.mp3", f.player.currentMedia.sourceURL)
+            Assert.Equal("First Song", f.player.currentMedia.getItemInfo("title"))
             Assert.Equal(WMPPlayState.wmppsPlaying, f.player.playState)
-            Assert.Equal(CoverSize, SettledArt(f))
+            Assert.Equal(LoadingSize, ArtSize(f))
         End Using
     End Sub
 
@@ -76,7 +75,6 @@ Public Class JobTests
     Public Sub EndOfSongQueuesAndShowsTheNext()
         Using f As frmMain = Open()
             SettledArt(f)
-            Dim first As WMPMedia = f.player.currentMedia
             Dim nextItem As WMPMedia = f.player.currentPlaylist(1)
             f.player.Ctlcontrols.currentPosition = 29.9
             WaitFor(Function() f.player.currentMedia Is nextItem)

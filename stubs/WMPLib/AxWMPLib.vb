@@ -94,16 +94,8 @@ Namespace AxWMPLib
         End Sub
 
         Friend Sub startPlaying()
-            If state = WMPPlayState.wmppsPlaying Then Return
-            If current Is Nothing Then
-                If currentPlaylist.count = 0 Then Return
-                begin(currentPlaylist(0))
-            Else
-                startedAt = Date.Now
-                state = WMPPlayState.wmppsPlaying
-                clock.Start()
-                RaiseEvent PlayStateChange(Me, New _WMPOCXEvents_PlayStateChangeEvent(state))
-            End If
+            If state = WMPPlayState.wmppsPlaying OrElse currentPlaylist.count = 0 Then Return
+            begin(If(current, currentPlaylist(0)))
         End Sub
 
         Friend Sub stopPlaying()
@@ -125,7 +117,7 @@ Namespace AxWMPLib
         End Sub
 
         Private Sub setState(ByVal newState As WMPPlayState)
-            If newState <> WMPPlayState.wmppsPlaying Then clock.Stop()
+            clock.Stop()
             If state = newState Then Return
             state = newState
             RaiseEvent PlayStateChange(Me, New _WMPOCXEvents_PlayStateChangeEvent(newState))

@@ -22,7 +22,7 @@ Namespace WMPLib
 
     ''' <summary>A media item: a file with its tags and any info set on it.</summary>
     Public Class WMPMedia
-        Public ReadOnly sourceURL As String
+        Private ReadOnly sourceURL As String
         Private info As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
         Private tags As Dictionary(Of String, String)
         Private seconds As Double
@@ -125,7 +125,7 @@ Namespace WMPLib
             owner = player
         End Sub
 
-        ''' <summary>Starts the current item, or the first; does nothing while playing.</summary>
+        ''' <summary>Starts the current item (from its start), or the first; does nothing while playing.</summary>
         Public Sub play()
             owner.startPlaying()
         End Sub
