@@ -116,7 +116,7 @@ Module modSongInfo
             Dim attrBooleanValue As Boolean
             Dim attrBlobValue() As Byte
             Dim attrWordValue As Short
-            Dim dataLen As Short
+            Dim dataLen As Integer
             Dim attrDoubleWordValue As Integer
             Dim attrLongWordValue As Long
             Dim i As Integer
@@ -150,7 +150,8 @@ Module modSongInfo
                         ' indexes point at the wrong value.
                         attrOrdinal = attrOrdinal + 1
                     Case 1 'BLOB value
-                        dataLen = br.ReadInt16
+                        ' The length is an unsigned 16-bit count, so a picture can take up to 65535 bytes.
+                        dataLen = br.ReadUInt16
                         ReDim attrBlobValue(dataLen - 1)
                         attrBlobValue = br.ReadBytes(dataLen)
 
@@ -314,7 +315,8 @@ Module modSongInfo
             'open file for random access
             Try
                 stream = New FileStream(fn, FileMode.Open, FileAccess.Read)
-                br = New BinaryReader(stream)
+                ' ID3v1 text is Latin-1, one byte a character.
+                br = New BinaryReader(stream, Text.Encoding.GetEncoding("iso-8859-1"))
             Catch e As Exception
             ' Any open failure is reported as one exception naming the file.
             Throw New Exception("Could not open " & fn)

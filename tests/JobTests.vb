@@ -204,8 +204,10 @@ Public Class JobTests
         Assert.Equal(0, tag.year)
         Assert.Equal(5, tag.track)
         Assert.Null(tag.genre)
-        WriteMp3("tags/rock.mp3", "A", "B", "C", 1, "1999", 17)
+        WriteMp3("tags/rock.mp3", "Café", "Señor", "C", 1, "1999", 17)
         tag = New ID3V1Tag("tags/rock.mp3")
+        Assert.Equal("Café", tag.title.TrimEnd(Chr(0)))
+        Assert.Equal("Señor", tag.artist.TrimEnd(Chr(0)))
         Assert.Equal(1999, tag.year)
         Assert.Equal("Rock", tag.genre)
 

@@ -46,7 +46,7 @@ Module TestSetup
             For i As Integer = 1 To CInt(Math.Ceiling(seconds * 16000 / 417))
                 w.Write(frame)
             Next
-            w.Write(Text.Encoding.ASCII.GetBytes("TAG" & title.PadRight(30, Chr(0)) & artist.PadRight(30, Chr(0)) &
+            w.Write(Text.Encoding.GetEncoding("iso-8859-1").GetBytes("TAG" & title.PadRight(30, Chr(0)) & artist.PadRight(30, Chr(0)) &
                 album.PadRight(30, Chr(0)) & year & New String(Chr(0), 29)))
             w.Write(New Byte() {5, genre})
         End Using

@@ -13,18 +13,19 @@ Public Class WmaTests
         Return New Guid(id).ToByteArray().Concat(BitConverter.GetBytes(CLng(24 + body.Length))).Concat(body).ToArray()
     End Function
 
-    ''' <summary>A header with an unrelated object, the content description and the extended block.</summary>
+    ''' <summary>A header with an unrelated object, the content description and the extended block (a year, a 40000-byte picture, the album).</summary>
     Private Shared Sub WriteWma(ByVal file As String, ByVal title As String, ByVal artist As String, ByVal albumType As Short)
         Dim content As New List(Of Byte)
         For Each s As String In {title, artist, "", "", ""}
             content.AddRange(BitConverter.GetBytes(CShort(If(s = "", 0, Utf16(s).Length))))
         Next
         content.AddRange(Utf16(title).Concat(Utf16(artist)))
-        Dim extended As New List(Of Byte)(BitConverter.GetBytes(CShort(2)))
+        Dim extended As New List(Of Byte)(BitConverter.GetBytes(CShort(3)))
         For Each entry In {Tuple.Create("WM/Year", CShort(3), BitConverter.GetBytes(2001)),
+                           Tuple.Create("WM/Picture", CShort(1), New Byte(39999) {}),
                            Tuple.Create("WM/AlbumTitle", albumType, Utf16("Wide Album"))}
             extended.AddRange(BitConverter.GetBytes(CShort(Utf16(entry.Item1).Length)).Concat(Utf16(entry.Item1)))
-            extended.AddRange(BitConverter.GetBytes(entry.Item2).Concat(BitConverter.GetBytes(CShort(entry.Item3.Length))).Concat(entry.Item3))
+            extended.AddRange(BitConverter.GetBytes(entry.Item2).Concat(BitConverter.GetBytes(CUShort(entry.Item3.Length))).Concat(entry.Item3))
         Next
         Dim objects As Byte() = AsfObject("8CABDCA1-A947-11CF-8EE4-00C00C205365", New Byte(79) {}).
             Concat(AsfObject("75B22633-668E-11CF-A6D9-00AA0062CE6C", content.ToArray())).
