@@ -292,8 +292,12 @@ Public Class frmMain
 
     Private Sub showAlbumArt(ByVal album As String, Optional ByVal artist As String = "")
         Dim sURL As String = "http://www.loading-images.example/loading/loading.gif"
-        ' The loading image stays until handleDownload replaces it.
-        picAlbumArt.Image = New Bitmap(New IO.MemoryStream(New Net.WebClient().DownloadData(sURL)))
+        ' The loading image stays until handleDownload replaces it. Offline, the picture is cleared.
+        Try
+            picAlbumArt.Image = New Bitmap(New IO.MemoryStream(New Net.WebClient().DownloadData(sURL)))
+        Catch
+            picAlbumArt.Image = Nothing
+        End Try
         picAlbumArt.SizeMode = PictureBoxSizeMode.StretchImage
 
         ' A missing album or artist becomes an empty string so the query still builds.
@@ -324,7 +328,8 @@ Public Class frmMain
         Dim sText As String
 
         If e.UserState = "search" Then
-            Dim arr() As String = Split(e.Result, "<div id=""Results")
+            ' A failed download reads as an empty page, so the sad image shows.
+            Dim arr() As String = Split(If(e.Error Is Nothing, e.Result, ""), "<div id=""Results")
             ' Fewer than two pieces means the results marker was not on the page.
             If arr.Length >= 2 Then
                 'Get the string that has all the results, but only the first result
@@ -348,11 +353,14 @@ Public Class frmMain
             Else
                 'Show sad loading icon
                 Dim sURL As String = "http://www.loading-images.example/loading/sad.gif"
-                picAlbumArt.Image = New Bitmap(New IO.MemoryStream(New Net.WebClient().DownloadData(sURL)))
+                Try
+                    picAlbumArt.Image = New Bitmap(New IO.MemoryStream(New Net.WebClient().DownloadData(sURL)))
+                Catch
+                End Try
                 picAlbumArt.SizeMode = PictureBoxSizeMode.StretchImage
             End If
         Else
-            Dim arr() As String = Split(e.Result, "registerImage")
+            Dim arr() As String = Split(If(e.Error Is Nothing, e.Result, ""), "registerImage")
             ' At least three pieces are needed so there is text after the second "registerImage".
             If arr.Length >= 3 Then
                 'Get the string after the second image registration
@@ -364,12 +372,18 @@ Public Class frmMain
 
                 ' Splitting on quotes gives outside, inside, outside, inside; arr(3) is the second
                 ' quoted string.
-                picAlbumArt.Image = New Bitmap(New IO.MemoryStream(New Net.WebClient().DownloadData(sText)))
+                Try
+                    picAlbumArt.Image = New Bitmap(New IO.MemoryStream(New Net.WebClient().DownloadData(sText)))
+                Catch
+                End Try
                 picAlbumArt.SizeMode = PictureBoxSizeMode.StretchImage
             Else
                 'Show sad loading icon
                 Dim sURL As String = "http://www.loading-images.example/loading/sad.gif"
-                picAlbumArt.Image = New Bitmap(New IO.MemoryStream(New Net.WebClient().DownloadData(sURL)))
+                Try
+                    picAlbumArt.Image = New Bitmap(New IO.MemoryStream(New Net.WebClient().DownloadData(sURL)))
+                Catch
+                End Try
                 picAlbumArt.SizeMode = PictureBoxSizeMode.StretchImage
             End If
         End If

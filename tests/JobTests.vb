@@ -139,6 +139,21 @@ Public Class JobTests
                 Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic, Nothing, {"<html></html>", Nothing, False, "art"}, Nothing)
             Raise(f, "handleDownload", Nothing, done)
             Assert.Equal(SadSize, ArtSize(f))
+
+            ' A download that fails: the site refuses, or the machine is offline.
+            Dim failed As Object = Activator.CreateInstance(GetType(Net.DownloadStringCompletedEventArgs),
+                Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic, Nothing, {Nothing, New Net.WebException("refused"), False, "search"}, Nothing)
+            Raise(f, "handleDownload", Nothing, failed)
+            Assert.Equal(SadSize, ArtSize(f))
+            Dim proxy As Net.IWebProxy = Net.WebRequest.DefaultWebProxy
+            Net.WebRequest.DefaultWebProxy = New Net.WebProxy("http://127.0.0.1:1")
+            Try
+                Raise(f.gridSongs, "OnDoubleClick", EventArgs.Empty)
+                Raise(f, "handleDownload", Nothing, failed)
+                Assert.Null(f.picAlbumArt.Image)
+            Finally
+                Net.WebRequest.DefaultWebProxy = proxy
+            End Try
         End Using
     End Sub
 
