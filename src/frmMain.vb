@@ -21,7 +21,7 @@ Public Class frmMain
     ''' </summary>
     Dim watchVolume As Boolean = True
     Dim lastMovement As Date
-    Dim files() As String
+    Dim files() As String = {}
 
     ''' <summary>
     ''' Handle program startup
@@ -31,7 +31,7 @@ Public Class frmMain
     ''' <remarks></remarks>
     Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' Pictures are collected once at startup; tmrScreenSaver only picks from this array.
-        files = IO.Directory.GetFiles("c:\pictures", "*.jpg", IO.SearchOption.AllDirectories)
+        If IO.Directory.Exists("c:\pictures") Then files = IO.Directory.GetFiles("c:\pictures", "*.jpg", IO.SearchOption.AllDirectories)
 
         lastMovement = Now
 
@@ -432,7 +432,10 @@ Public Class frmMain
             lblSSArtist.Visible = True
 
             Dim iRand As Integer = objRandom.Next(0, files.Length)
-            picScreenSaver.Image = Image.FromFile(files(iRand))
+            ' The picture shown before is released, and with it its file.
+            Dim oldImage As Image = picScreenSaver.Image
+            If files.Length > 0 Then picScreenSaver.Image = Image.FromFile(files(iRand))
+            If oldImage IsNot Nothing Then oldImage.Dispose()
             Cursor.Hide()
             picScreenSaver.Visible = True
         End If

@@ -175,6 +175,18 @@ Public Class JobTests
             Raise(f.tmrScreenSaver, "OnTick", EventArgs.Empty)
             Assert.False(f.picScreenSaver.Visible)
         End Using
+
+        ' No pictures folder: the player starts, and the slideshow has no picture to show.
+        IO.Directory.Move("c:\pictures", "pictures.off")
+        Try
+            Using f As frmMain = Open()
+                SetField(f, "lastMovement", Now.AddMinutes(-1))
+                Raise(f.tmrScreenSaver, "OnTick", EventArgs.Empty)
+                Assert.Null(f.picScreenSaver.Image)
+            End Using
+        Finally
+            IO.Directory.Move("pictures.off", "c:\pictures")
+        End Try
     End Sub
 
     <Fact>
