@@ -188,16 +188,21 @@ Public Class frmMain
     ''' <param name="e"></param>
     ''' <remarks></remarks>
     Private Sub player_CurrentItemChange(ByVal sender As Object, ByVal e As AxWMPLib._WMPOCXEvents_CurrentItemChangeEvent) Handles player.CurrentItemChange
-        'Add a random item
-        Dim iRand As Integer = objRandom.Next(0, gridSongs.Rows.Count)
-        Dim objMedia = player.newMedia(gridSongs.Rows(iRand).Tag)
-        ' Stored as a string; it converts back to an Integer when used as a row index below.
-        objMedia.setItemInfo("row", CStr(iRand))
-        player.currentPlaylist.appendItem(objMedia)
+        'Add a random item, when a refresh left any songs
+        If gridSongs.Rows.Count > 0 Then
+            Dim iRand As Integer = objRandom.Next(0, gridSongs.Rows.Count)
+            Dim objMedia = player.newMedia(gridSongs.Rows(iRand).Tag)
+            ' Stored as a string; it converts back to an Integer when used as a row index below.
+            objMedia.setItemInfo("row", CStr(iRand))
+            player.currentPlaylist.appendItem(objMedia)
+        End If
 
-        'Highlight and show the current song
-        gridSongs.Rows(player.currentMedia.getItemInfo("row")).Selected = True
-        gridSongs.FirstDisplayedScrollingRowIndex = player.currentMedia.getItemInfo("row")
+        'Highlight and show the current song. A row stored before a refresh to a shorter list is
+        'past its end, and then neither is done.
+        If player.currentMedia.getItemInfo("row") < gridSongs.Rows.Count Then
+            gridSongs.Rows(player.currentMedia.getItemInfo("row")).Selected = True
+            gridSongs.FirstDisplayedScrollingRowIndex = player.currentMedia.getItemInfo("row")
+        End If
 
         'Just for gaurdianship - I don't want to crash your computer
         player.Ctlcontrols.play()
@@ -208,7 +213,7 @@ Public Class frmMain
         End If
 
         'Show album art
-        showAlbumArt(gridSongs.Rows(player.currentMedia.getItemInfo("row")).Cells(1).Value, gridSongs.Rows(player.currentMedia.getItemInfo("row")).Cells(2).Value)
+        If player.currentMedia.getItemInfo("row") < gridSongs.Rows.Count Then showAlbumArt(gridSongs.Rows(player.currentMedia.getItemInfo("row")).Cells(1).Value, gridSongs.Rows(player.currentMedia.getItemInfo("row")).Cells(2).Value)
     End Sub
 
     Private Sub player_DurationUnitChange(ByVal sender As System.Object, ByVal e As AxWMPLib._WMPOCXEvents_DurationUnitChangeEvent) Handles player.DurationUnitChange
@@ -241,7 +246,7 @@ Public Class frmMain
 
     Private Sub player_PlayStateChange(ByVal sender As Object, ByVal e As AxWMPLib._WMPOCXEvents_PlayStateChangeEvent) Handles player.PlayStateChange
         ' A finished song also queues another random song, so the playlist never runs dry.
-        If e.newState = WMPLib.WMPPlayState.wmppsMediaEnded Then
+        If e.newState = WMPLib.WMPPlayState.wmppsMediaEnded And gridSongs.Rows.Count > 0 Then
             'Add a random item
             Dim iRand As Integer = objRandom.Next(0, gridSongs.Rows.Count)
             Dim objMedia = player.newMedia(gridSongs.Rows(iRand).Tag)
@@ -260,7 +265,7 @@ Public Class frmMain
 
     Private Sub TabControl2_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TabControl2.SelectedIndexChanged
         ' Index 1 is the Lyrics tab, so the search only runs when lyrics are opened.
-        If TabControl2.SelectedIndex = 1 Then
+        If TabControl2.SelectedIndex = 1 AndAlso player.currentMedia.getItemInfo("row") < gridSongs.Rows.Count Then
             Dim sArtist As String = gridSongs.Rows(player.currentMedia.getItemInfo("row")).Cells(1).Value
             sArtist = sArtist.Replace(" ", "+")
             Dim sSong As String = gridSongs.Rows(player.currentMedia.getItemInfo("row")).Cells(0).Value

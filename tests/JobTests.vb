@@ -33,6 +33,16 @@ Public Class JobTests
             f.btnRefreshSongs.PerformClick()
             Assert.Equal(1, f.gridSongs.Rows.Count)
             Assert.Equal("Fourth", RowOf(f, "Fourth").Cells(0).Value)
+
+            ' Queued items keep rows of the old list; an empty folder leaves none of them.
+            IO.Directory.CreateDirectory("empty")
+            f.txtMusicFolder.Text = IO.Path.GetFullPath("empty")
+            f.btnRefreshSongs.PerformClick()
+            f.TabControl2.SelectedIndex = 1
+            Dim nextItem As WMPMedia = f.player.currentPlaylist(1)
+            f.player.Ctlcontrols.currentPosition = 29.9
+            WaitFor(Function() f.player.currentMedia Is nextItem)
+            Assert.Equal(WMPPlayState.wmppsPlaying, f.player.playState)
         End Using
     End Sub
 
