@@ -217,8 +217,8 @@ Public Class frmMain
     End Sub
 
     Private Sub player_DurationUnitChange(ByVal sender As System.Object, ByVal e As AxWMPLib._WMPOCXEvents_DurationUnitChangeEvent) Handles player.DurationUnitChange
-        lblSongDuration.Text = player.currentMedia.markerCount
-        lblSSTime.Text = player.currentMedia.markerCount
+        lblSongDuration.Text = player.currentMedia.durationString
+        lblSSTime.Text = player.currentMedia.durationString
     End Sub
 
     ''' <summary>
@@ -267,9 +267,9 @@ Public Class frmMain
         ' Index 1 is the Lyrics tab, so the search only runs when lyrics are opened.
         If TabControl2.SelectedIndex = 1 AndAlso player.currentMedia.getItemInfo("row") < gridSongs.Rows.Count Then
             Dim sArtist As String = gridSongs.Rows(player.currentMedia.getItemInfo("row")).Cells(1).Value
-            sArtist = sArtist.Replace(" ", "+")
+            sArtist = Net.WebUtility.UrlEncode(sArtist)
             Dim sSong As String = gridSongs.Rows(player.currentMedia.getItemInfo("row")).Cells(0).Value
-            sSong = sSong.Replace(" ", "+")
+            sSong = Net.WebUtility.UrlEncode(sSong)
 
             ' btnI asks the search engine to jump straight to its first hit, limited to one lyrics
             ' site.
@@ -307,13 +307,13 @@ Public Class frmMain
 
         ' A missing album or artist becomes an empty string so the query still builds.
         If album <> Nothing Then
-            album = album.Replace(" ", "+")
+            album = Net.WebUtility.UrlEncode(album)
         Else
             album = ""
         End If
 
         If artist <> Nothing Then
-            artist = artist.Replace(" ", "+")
+            artist = Net.WebUtility.UrlEncode(artist)
         Else
             artist = ""
         End If
