@@ -55,13 +55,6 @@ Namespace WMPLib
             End Get
         End Property
 
-        ''' <summary>A plain MP3 has no markers; the stand-in reads no other file's markers.</summary>
-        Public ReadOnly Property markerCount() As Integer
-            Get
-                Return 0
-            End Get
-        End Property
-
         Private Sub readFile()
             If tags IsNot Nothing Then Return
             tags = New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
