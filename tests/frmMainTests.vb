@@ -1,7 +1,7 @@
 Imports WMPLib
 
-''' <summary>One test a job of shared/JOBS.md, through frmMain as the program runs it.</summary>
-Public Class JobTests
+''' <summary>What the jukebox window does, through frmMain as the program runs it, and the ID3v1 trailer rules.</summary>
+Public Class frmMainTests
 
     <Fact>
     Public Sub StartListsSongsPlaysOneAndShowsItsArt()
