@@ -373,10 +373,10 @@ Public Class frmMain
                 'Split across the quotes
                 arr = Split(sText, """")
                 'Take the image URL out of the results
-                sText = arr(3)
-
                 ' Splitting on quotes gives outside, inside, outside, inside; arr(3) is the second
                 ' quoted string.
+                sText = arr(3)
+
                 Try
                     picAlbumArt.Image = New Bitmap(New IO.MemoryStream(New Net.WebClient().DownloadData(sText)))
                 Catch
