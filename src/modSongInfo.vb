@@ -318,8 +318,8 @@ Module modSongInfo
                 ' ID3v1 text is Latin-1, one byte a character.
                 br = New BinaryReader(stream, Text.Encoding.GetEncoding("iso-8859-1"))
             Catch e As Exception
-            ' Any open failure is reported as one exception naming the file.
-            Throw New Exception("Could not open " & fn)
+                ' Any open failure is reported as one exception naming the file.
+                Throw New Exception("Could not open " & fn)
             End Try
 
             ' Every exception from here on is swallowed. This includes a missing tag, a file
